@@ -12,6 +12,8 @@ Partial Public Class Form1
         Public iBookmark As Integer
         Public tb As FastColoredTextBox
     End Class
+    Public Class TbInfo
+    End Class
     Private lastNavigatedDateTime As DateTime = DateTime.Now
 
     Private tbFindChanged As Boolean = False
