@@ -514,7 +514,7 @@ Partial Public Class Form1
         Dim xmlPath As String = Application.StartupPath + "\" + lng + ".xml"
         MsgBox(xmlPath)
         newTb.DescriptionFile = xmlPath
-        newTb.OpenFile(filename)
+        If filename IsNot Nothing Then newTb.OpenFile(filename)
         Dim sss As String = newTb.Text
         ' Clearing undo after loading stops the first undo from wiping the loaded text. Resetting
         ' IsChanged marks a freshly opened tab as unmodified.
@@ -543,12 +543,31 @@ Partial Public Class Form1
         End If
     End Sub
 
+    Private Sub NewToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles NewToolStripMenuItem.Click, ToolStripButton1.Click
+        newtab(Nothing)
+    End Sub
+
     ''' <summary>
-    ''' The extension comparison is case-sensitive, so ".BAT" or ".Vb" fall through to "N".
+    ''' Writes the current tab's text to the path in its Tag; a "[new]" tab asks for one first.
+    ''' </summary>
+    Private Sub SaveToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles SaveToolStripMenuItem.Click, ToolStripButton3.Click
+        If CurrentTB Is Nothing Then Return
+        Dim tb As FATabStripItem = tsFiles.SelectedItem
+        If tb.Tag Is Nothing Then
+            If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Return
+            tb.Tag = SaveFileDialog1.FileName
+            tb.Title = Path.GetFileName(SaveFileDialog1.FileName)
+        End If
+        File.WriteAllText(tb.Tag, CurrentTB.Text)
+        CurrentTB.IsChanged = False
+    End Sub
+
+    ''' <summary>
+    ''' The extension comparison ignores case, so ".BAT" or ".Vb" find their language too.
     ''' </summary>
     Private Function detectlng(filename As String)
         Dim ext As String
-        ext = System.IO.Path.GetExtension(filename)
+        ext = LCase(System.IO.Path.GetExtension(filename))
         If ext = ".bat" Then
             Return "bat"
         ElseIf ext = ".vb" Then
