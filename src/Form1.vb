@@ -504,6 +504,8 @@ Partial Public Class Form1
         newTb.RightBracket = ")"c
         newTb.RightBracket2 = "}"c
         newTb.ToolTipDelay = 100
+        popupMenu = New AutocompleteMenu(newTb)
+        BuildAutocompleteMenu()
 
 
         ' An unknown extension yields "N", so the description file looked for becomes N.xml.
