@@ -65,9 +65,6 @@ Namespace FastColoredTextBoxNS
         Public Property Parent As AutocompleteMenu
         Public Overridable Property ToolTipTitle As String
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(text As String)
             Me.Text = text
         End Sub
