@@ -105,7 +105,7 @@ Namespace FastColoredTextBoxNS
             Dim lines = Text.Split(ChrW(10))
             Dim indent = Regex.Match(lines(caret.iLine - 1), "^[ \t]*").Value
             Dim own = Regex.Match(lines(caret.iLine), "^[ \t]*").Value
-            Dim lineStart = PlaceToIndex(New Place(0, caret.iLine))
+            Dim lineStart = SelectionStart - caret.iChar
             [Select](lineStart, own.Length)
             SelectedText = indent
             [Select](lineStart + indent.Length + Math.Max(0, caret.iChar - own.Length), 0)
