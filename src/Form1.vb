@@ -351,7 +351,7 @@ Partial Public Class Form1
             Dim oldStart As Place
             oldStart = r.[End]
             r.Start = enterPlace
-            r.[End] = r.[End]
+            r.[End] = oldStart
             'add line break
             Return Environment.NewLine + r.Text
         End Function

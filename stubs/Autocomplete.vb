@@ -17,8 +17,19 @@ Namespace FastColoredTextBoxNS
 
     Public Class Range
         Public ReadOnly tb As FastColoredTextBox
-        Public Start As Place
+        Private _start As Place
         Public [End] As Place
+
+        ''' <summary>Setting the start collapses the range onto it.</summary>
+        Public Property Start As Place
+            Get
+                Return _start
+            End Get
+            Set(value As Place)
+                _start = value
+                [End] = value
+            End Set
+        End Property
 
         Public Sub New(tb As FastColoredTextBox, start As Place, [end] As Place)
             Me.tb = tb
@@ -39,7 +50,7 @@ Namespace FastColoredTextBoxNS
 
         ''' <summary>Moves the start one character left; this editor has no folding.</summary>
         Public Sub GoLeftThroughFolded()
-            Start.iChar -= 1
+            _start.iChar -= 1
         End Sub
 
         Public ReadOnly Property Text As String

@@ -67,6 +67,7 @@ Public Class EditorTests
             Assert.Equal({"[Line break]"}, Offered(form))
             Press(tb, Keys.Enter)
             Assert.Equal("if x }" & Environment.NewLine & "abc", tb.Text)
+            Assert.Equal(tb.TextLength, tb.SelectionStart)
         End Using
     End Sub
 End Class
