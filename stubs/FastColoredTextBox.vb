@@ -28,7 +28,6 @@ Namespace FastColoredTextBoxNS
         Inherits RichTextBox
         Implements ISupportInitialize
 
-        Private ReadOnly styles As New List(Of Style)
         Private ReadOnly rules As New List(Of KeyValuePair(Of Regex, Color))
         Private descriptionPath As String
         Private coloring As Boolean
@@ -90,8 +89,8 @@ Namespace FastColoredTextBoxNS
             End Set
         End Property
 
+        ''' <summary>Accepted and not drawn: this editor shows only the description file's colours.</summary>
         Public Sub AddStyle(style As Style)
-            styles.Add(style)
         End Sub
 
         Public Sub OpenFile(fileName As String)
