@@ -348,10 +348,10 @@ Partial Public Class Form1
             On Error Resume Next
             'find start of line
             Dim r = Parent.Fragment
-            Dim oldStart As Place
-            oldStart = r.[End]
+            Dim oldEnd As Place
+            oldEnd = r.[End]
             r.Start = enterPlace
-            r.[End] = oldStart
+            r.[End] = oldEnd
             'add line break
             Return Environment.NewLine + r.Text
         End Function
