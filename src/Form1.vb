@@ -517,7 +517,6 @@ Partial Public Class Form1
         MsgBox(xmlPath)
         newTb.DescriptionFile = xmlPath
         If filename IsNot Nothing Then newTb.OpenFile(filename)
-        Dim sss As String = newTb.Text
         ' Clearing undo after loading stops the first undo from wiping the loaded text. Resetting
         ' IsChanged marks a freshly opened tab as unmodified.
         newTb.ClearUndo()
