@@ -480,8 +480,8 @@ Partial Public Class Form1
 
         newTb.AddStyle(New MarkerStyle(New SolidBrush(Color.FromArgb(50, Color.Gray))))
         'create tab
-        Dim tb As New FATabStripItem(If(filename IsNot Nothing, Path.GetFileName(filename), "[new]"), newTb)
-        tb.Tag = filename
+        Dim tab As New FATabStripItem(If(filename IsNot Nothing, Path.GetFileName(filename), "[new]"), newTb)
+        tab.Tag = filename
         newTb.BorderStyle = BorderStyle.None
 
         ' TextChangedDelayed fires after 3000 ms without typing, and the other delayed events
@@ -524,8 +524,8 @@ Partial Public Class Form1
         newTb.IsChanged = False
         ' The tab is added and selected before focusing the editor, so focus goes to a visible
         ' control.
-        tsFiles.AddTab(tb)
-        tsFiles.SelectedItem = tb
+        tsFiles.AddTab(tab)
+        tsFiles.SelectedItem = tab
         newTb.Focus()
 
     End Sub
@@ -553,13 +553,13 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub SaveToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles SaveToolStripMenuItem.Click, ToolStripButton3.Click
         If CurrentTB Is Nothing Then Return
-        Dim tb As FATabStripItem = tsFiles.SelectedItem
-        If tb.Tag Is Nothing Then
+        Dim tab As FATabStripItem = tsFiles.SelectedItem
+        If tab.Tag Is Nothing Then
             If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Return
-            tb.Tag = SaveFileDialog1.FileName
-            tb.Title = Path.GetFileName(SaveFileDialog1.FileName)
+            tab.Tag = SaveFileDialog1.FileName
+            tab.Title = Path.GetFileName(SaveFileDialog1.FileName)
         End If
-        File.WriteAllText(tb.Tag, CurrentTB.Text)
+        File.WriteAllText(tab.Tag, CurrentTB.Text)
         CurrentTB.IsChanged = False
     End Sub
 
